@@ -15,6 +15,13 @@ Module CarpetMachine
         Return b
     End Function
 
+    ' The path under Folder that a frame's data names, with its folders made.
+    Private Function PathUnder(Folder As String, data As Byte()) As String
+        Dim Name As String = Path.Combine(Folder, Encoding.ASCII.GetString(data))
+        Directory.CreateDirectory(Path.GetDirectoryName(Name))
+        Return Name
+    End Function
+
     Sub Main(ByVal sArgs() As String)
         Dim Folder As String = sArgs(1)
         Dim FileName As String = Nothing
@@ -38,8 +45,7 @@ Module CarpetMachine
 
             Select Case command
                 Case "F"
-                    FileName = Path.Combine(Folder, Encoding.ASCII.GetString(data))
-                    Directory.CreateDirectory(Path.GetDirectoryName(FileName))
+                    FileName = PathUnder(Folder, data)
                     Stream = File.Create(FileName)
                 Case "W"
                     If size > 0 Then
@@ -48,8 +54,7 @@ Module CarpetMachine
                         Stream.Close()
                     End If
                 Case "C"
-                    Dim Name As String = Path.Combine(Folder, Encoding.ASCII.GetString(data))
-                    Directory.CreateDirectory(Path.GetDirectoryName(Name))
+                    Dim Name As String = PathUnder(Folder, data)
                     File.Delete(Name)
                     File.Move(FileName, Name)
             End Select
