@@ -23,6 +23,7 @@ Public Class Form1
 
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        Dim FileStream As FileStream = Nothing
         Try
             Dim I As Integer
             For I = 0 To cboComPort.Items.Count - 1
@@ -39,6 +40,7 @@ Public Class Form1
                     End If
                     SerialPort1.Close()
                 Catch ex As Exception
+                    SerialPort1.Close()
                     ErrorListBox.Items.Insert(0, cboComPort.Text & " Error")
                 End Try
 
@@ -57,9 +59,11 @@ Public Class Form1
             Dim FinalFileName As String = "image/" & LatinNameTB.Text & ".bmp"
             ' Data goes to a temporary name and gets its final name only after every packet is
             ' accepted.
-            SendPack("F", Encoding.ASCII.GetBytes(TempFileName), TempFileName.Length)
+            If SendPack("F", Encoding.ASCII.GetBytes(TempFileName), TempFileName.Length) <> "Sent" Then
+                Throw New IOException("open err: " & TempFileName)
+            End If
 
-            Dim FileStream = File.Open(PathNameTB.Text, FileMode.Open)
+            FileStream = File.Open(PathNameTB.Text, FileMode.Open)
 
             ProgressBar1.Minimum = 0
             ' The extra 1 lets the full byte count still pass the check in SetProgressValue.
@@ -72,12 +76,15 @@ Public Class Form1
             Do
                 ' The last Read returns 0, so an empty "W" packet ends the data.
                 Size = FileStream.Read(BytePack, 0, 100)
-
+                ' A packet that is still not accepted after 10 tries ends the transfer.
+                Dim Tries As Integer = 0
 
                 Do
                     Feedback = SendPack("W", BytePack, Size)
                     If Feedback <> "Sent" Then
                         ErrorListBox.Items.Insert(0, "write err: " & Feedback)
+                        Tries = Tries + 1
+                        If Tries = 10 Then Throw New IOException("write err: " & Feedback)
                     End If
                 Loop While Feedback <> "Sent"
 
@@ -86,10 +93,11 @@ Public Class Form1
 
             Loop While Size > 0
 
+            If SendPack("C", Encoding.ASCII.GetBytes(FinalFileName), FinalFileName.Length) <> "Sent" Then
+                Throw New IOException("rename err: " & FinalFileName)
+            End If
+
             Me.Text = FinSize & " Bytes Sent successfully."
-
-
-            SendPack("C", Encoding.ASCII.GetBytes(FinalFileName), FinalFileName.Length)
 
             FileStream.Close()
 
@@ -97,6 +105,7 @@ Public Class Form1
             SerialPort1.Close()
         Catch ex As Exception
             MsgBox(ex.Message)
+            If FileStream IsNot Nothing Then FileStream.Close()
             SerialPort1.Close()
         End Try
 
@@ -165,6 +174,8 @@ Public Class Form1
         Dim s As String = Str(v) & "B"
         Dim f As New Font("Arial", 8.25!, FontStyle.Regular)
         G.DrawString(s, f, Brushes.Black, New PointF(ProgressBar1.Width / 2 - 10, ProgressBar1.Height / 2 - 7))
+        f.Dispose()
+        G.Dispose()
     End Sub
 
 

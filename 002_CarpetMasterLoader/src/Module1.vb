@@ -95,7 +95,7 @@ Class UartPack
 
         ' Frame layout is 0x01, the count, then the escaped bytes.
         MSComm1.Write(Chr(&H1))
-        MSComm1.Write(Chr(SentNumber))
+        MSComm1.Write(New Byte() {SentNumber}, 0, 1)
         MSComm1.Write(SentS, 0, charcount)
     End Sub
 
