@@ -17,7 +17,7 @@ Module Module1
             Form1.ShowDialog()
         End If
     End Sub
-    Function GetFTPortNuumber() As Integer
+    Function GetFTPortNumber() As Integer
         Dim ftStatus As Long
         Dim ComNumber As Long
         Dim ftHandle As Integer ' FTD2XX handle
