@@ -31,7 +31,6 @@ Public Class Form1
                 cboComPort.Text = cboComPort.Items.Item(I)
                 SerialPort1.PortName = cboComPort.Text
                 SerialPort1.BaudRate = cboBaudRate.Text
-                cboComPort.Text = cboComPort.Items.Item(I)
                 Try
                     SerialPort1.Open()
                     ' The port is left open only when the empty "T" packet gets "G" back.
